@@ -1252,9 +1252,9 @@ free_init:
             P.Dispose()
         End Using
 
-        ' Reached whenever the scan loop finishes, including when no adapter matched. Link
-        ' stores this result as the connection state.
-        Return True
+        ' Link stores this result as the connection state: True only when a matching adapter
+        ' was opened and the controller behind it answered.
+        Return bFound And bOpen
 
     End Function
 
