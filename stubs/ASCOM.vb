@@ -72,6 +72,7 @@ Namespace ASCOM
 
         Public Overrides Property ApplicationName As String = "ASCOM"
 
+        ''' <summary>Mono's settings classes initialize their provider without a name.</summary>
         Public Overrides Sub Initialize(ByVal name As String, ByVal config As System.Collections.Specialized.NameValueCollection)
             MyBase.Initialize(If(String.IsNullOrEmpty(name), "ASCOM.SettingsProvider", name), config)
         End Sub
