@@ -1194,10 +1194,10 @@ Imports System.Runtime.InteropServices
                                 Else
                                     log.LogMessage("DeviceConnect", "Device NOT found")
                                 End If
-                                ' bFound becomes True once a matching adapter is opened and
-                                ' configured, whatever J_CheckPresence returned. The loop
-                                ' therefore stops at the first such adapter.
-                                bFound = True
+                                ' bFound becomes True only once the controller behind a
+                                ' matching adapter answers, so the scan goes on past a silent
+                                ' one.
+                                bFound = bOpen
                             End If
 
                             If Not bOpen Then
@@ -1212,7 +1212,7 @@ Imports System.Runtime.InteropServices
 
                             ' Reached for every configured adapter, whether or not logging is
                             ' enabled.
-                            bFound = True
+                            bFound = bOpen
                         End If
 
                     Else
@@ -1245,10 +1245,10 @@ free_init:
 
         Using P As New Profile
             P.DeviceType = "Focuser"
-            ' Stores the serial of the last adapter inspected in the scan, at the profile
+            ' Stores the serial of the adapter whose controller answered, at the profile
             ' root. The next DeviceConnect then tries FT_OpenBySerialNumber with it before
             ' scanning again.
-            P.WriteValue(driverID, "Device Serial Number", FT_Serial_Number)
+            If bFound Then P.WriteValue(driverID, "Device Serial Number", FT_Serial_Number)
             P.Dispose()
         End Using
 

@@ -15,12 +15,15 @@ Public Module D2XX_Unit_NET
     Public FT_Serial_Number As String
     Public FT_RxQ_Bytes As Integer
 
-    ' The adapter: one attached; a test unplugs it by clearing Plugged.
+    ' The adapter: one attached; a test unplugs it by clearing Plugged, or lists before it
+    ' SilentAdapters more of its kind, with nothing behind them that answers.
     Public Plugged As Boolean = True
+    Public SilentAdapters As Integer = 0
     Public Const AdapterDescription As String = "FT232R USB UART"
     Public Const AdapterSerialNumber As String = "BR000001"
     Private Const AdapterHandle As Integer = 1001
-    Private IsOpen As Boolean
+    Private Const SilentHandle As Integer = 2000
+    Private OpenHandle As Integer = -1
     Private Reply As String = ""
 
     ' The controller: powered or not (switched off, it answers nothing), the commands it received,
@@ -34,14 +37,14 @@ Public Module D2XX_Unit_NET
     Private Position, Target As Integer
 
     Public Function FT_GetNumberOfDevices(ByRef NumDevs As Integer, ByVal Buffer As String, ByVal Flags As Integer) As Integer
-        NumDevs = If(Plugged, 1, 0)
+        NumDevs = If(Plugged, 1 + SilentAdapters, 0)
         Return FT_OK
     End Function
 
     ''' <summary>Flags ending in 1 ask for the serial number, ending in 2 for the description.</summary>
     Public Function FT_GetDeviceString(ByVal Index As Integer, ByRef Buffer As String, ByVal Flags As Integer) As Integer
-        If Not Plugged Or Index <> 0 Then Return FT_DEVICE_NOT_FOUND
-        Buffer = If((Flags And 3) = 1, AdapterSerialNumber, AdapterDescription) + Chr(0)
+        If Not Plugged Or Index < 0 Or Index > SilentAdapters Then Return FT_DEVICE_NOT_FOUND
+        Buffer = If((Flags And 3) = 2, AdapterDescription, If(Index = SilentAdapters, AdapterSerialNumber, "SILENT" & Index)) + Chr(0)
         Return FT_OK
     End Function
 
@@ -53,16 +56,22 @@ Public Module D2XX_Unit_NET
         Return Open(Description, Flags, Handle)
     End Function
 
-    ''' <summary>Flags 1 opens by serial number, 2 by description.</summary>
+    ''' <summary>Flags 1 opens by serial number, 2 by description; a silent adapter's handle counts from SilentHandle.</summary>
     Private Function Open(ByVal Name As String, ByVal Flags As Integer, ByRef Handle As Integer) As Integer
-        If Not Plugged OrElse Name <> If(Flags = 1, AdapterSerialNumber, AdapterDescription) Then Return FT_DEVICE_NOT_FOUND
-        IsOpen = True
-        Handle = AdapterHandle
+        Dim silent As Integer
+        If Plugged AndAlso Flags = 1 AndAlso Name.StartsWith("SILENT") AndAlso Integer.TryParse(Mid(Name, 7), silent) AndAlso silent < SilentAdapters Then
+            OpenHandle = SilentHandle + silent
+        ElseIf Plugged AndAlso Name = If(Flags = 1, AdapterSerialNumber, AdapterDescription) Then
+            OpenHandle = AdapterHandle
+        Else
+            Return FT_DEVICE_NOT_FOUND
+        End If
+        Handle = OpenHandle
         Return FT_OK
     End Function
 
     Private Function Status(ByVal Handle As Integer) As Integer
-        Return If(IsOpen AndAlso Plugged AndAlso Handle = AdapterHandle, FT_OK, FT_INVALID_HANDLE)
+        Return If(Plugged AndAlso Handle = OpenHandle, FT_OK, FT_INVALID_HANDLE)
     End Function
 
     Public Function FT_ResetDevice(ByVal Handle As Integer) As Integer
@@ -87,8 +96,8 @@ Public Module D2XX_Unit_NET
     End Function
 
     Public Function FT_Close(ByVal Handle As Integer) As Integer
-        If Not IsOpen Or Handle <> AdapterHandle Then Return FT_INVALID_HANDLE
-        IsOpen = False
+        If Handle <> OpenHandle Then Return FT_INVALID_HANDLE
+        OpenHandle = -1
         Return FT_OK
     End Function
 
@@ -103,7 +112,7 @@ Public Module D2XX_Unit_NET
     Public Function FT_Write_String(ByVal Handle As Integer, ByVal Data As String, ByVal Length As Integer, ByRef Written As Integer) As Integer
         If Status(Handle) <> FT_OK Then Return Status(Handle)
         Written = Length
-        If Powered Then Reply = Answer(Left(Data, Length).TrimEnd(ControlChars.Cr)) + vbCr
+        If Powered And Handle = AdapterHandle Then Reply = Answer(Left(Data, Length).TrimEnd(ControlChars.Cr)) + vbCr
         Return FT_OK
     End Function
 

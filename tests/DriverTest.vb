@@ -15,6 +15,7 @@ Public MustInherit Class DriverTest
         Profile.Folder = Path.Combine(Path.GetTempPath(), "BravaRoTests", Guid.NewGuid().ToString())
         D2XX_Unit_NET.Plugged = True
         D2XX_Unit_NET.Powered = True
+        D2XX_Unit_NET.SilentAdapters = 0
         D2XX_Unit_NET.ProbeReading = 2931
         D2XX_Unit_NET.Commands.Clear()
         Focuser.b_USB_busy = False

@@ -49,6 +49,7 @@ Public Class DriverTests
         Driver.Connected = False
 
         WriteSetting("Device Serial Number", "GONE0001")
+        D2XX_Unit_NET.SilentAdapters = 1
         Driver.Connected = True
         Assert.True(Driver.Connected)
         Assert.Contains("Scan available devices", File.ReadAllText(Focuser.log.LogFileName))
