@@ -532,8 +532,8 @@ Imports System.Runtime.InteropServices
 
                 b_USB_busy = True
                 ' The position is read back from the controller on every get and cached.
-                ' SaveProfileSettings writes the cache to the registry on disconnect, and the
-                ' next connect uploads it again.
+                ' DeviceDisconnect reads it once more before SaveProfileSettings writes it to the
+                ' registry, and the next connect uploads it again.
                 m_AbsolutePosition = J_get_Absolute_Position
                 b_USB_busy = False
 
@@ -823,6 +823,10 @@ Imports System.Runtime.InteropServices
 
             ' Halt device
             ret = J_Halt()
+            ' The position saved below is the one the motor stopped at, not the last one read
+            ' through Position. A failed read (999999) keeps the cached one.
+            Dim stopped_position As Integer = J_get_Absolute_Position()
+            If stopped_position <> 999999 Then m_AbsolutePosition = stopped_position
             b_USB_busy = False
 
         End If

@@ -148,11 +148,10 @@ Public Class DriverTests
         Dim driver As Focuser = Connected()
         driver.Move(1500)
         WaitWhileMoving()
-        Assert.Equal(1500, driver.Position)
         Commands.Clear()
         driver.Connected = False
         Assert.False(driver.Connected)
-        Assert.Equal({"FTW0      ", "FPWHN07030", "FMHALTMOVE"}, Commands)
+        Assert.Equal({"FTW0      ", "FPWHN07030", "FMHALTMOVE", "FSP       "}, Commands)
         Assert.Equal("1500", ReadSetting("Position"))
 
         driver = Connected()
