@@ -19,8 +19,19 @@ Partial Public Class SetupDialogForm
         Focuser.m_HoldCurrentPercent = txtHoldCurrentPercent.Text
         Focuser.m_FullCurrentPercent = txtFullCurrentPercentage.Text
         ' The forced initial position becomes the absolute position only here, on OK. It uses the
-        ' value last accepted by txtInitialPosition_Leave.
-        If Focuser.m_SetInitialPosition = True Then Focuser.m_AbsolutePosition = Focuser.m_InitialPosition
+        ' value last accepted by txtInitialPosition_Leave. Unforced, a connected controller keeps
+        ' the position it has, not the one the profile saved at the last disconnect.
+        If Focuser.m_SetInitialPosition = True Then
+            Focuser.m_AbsolutePosition = Focuser.m_InitialPosition
+        ElseIf Focuser.m_connected = True Then
+            While Focuser.b_USB_busy = True
+                Application.DoEvents()
+            End While
+            Focuser.b_USB_busy = True
+            Dim position As Integer = Config.J_get_Absolute_Position()
+            Focuser.b_USB_busy = False
+            If position <> 999999 Then Focuser.m_AbsolutePosition = position
+        End If
         ' Microstep codes are ordinals (1 full, 2 half, 3 quarter, 4 eighth), not divisors.
         ' Quarter is 3, not 4. The click handlers and Update_Controls use the same mapping.
         If rbMicroStepFull.Checked = True Then Focuser.m_Microstepping = 1

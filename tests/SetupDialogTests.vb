@@ -6,7 +6,8 @@ Public Class SetupDialogTests
     Public Sub The_dialog_shows_the_profile_and_OK_saves_and_uploads_it_while_Cancel_discards_the_settings()
         WriteSetting("Max position", "20000")
         WriteSetting("Max position", "30000", 2)
-        Connected()
+        Connected().Move(1500)
+        WaitWhileMoving()
         ASCOM.BravaRo.My.MySettings.Default.CommPort = "COM7"
         WithSetupDialog(Sub(form)
                             Assert.Equal("20000", Field(Of TextBox)(form, "txtMaxPosition").Text)
@@ -19,6 +20,7 @@ Public Class SetupDialogTests
         Assert.Equal(2, Focuser.m_CurrentProfile)
         Assert.Contains("FPWI500   ", Commands)
         Assert.Contains("FPWE30000 ", Commands)
+        Assert.Equal("FSW1500   ", Commands.Last())
         Assert.Equal("COM7", ReadSetting("CommPort", ""))
 
         ASCOM.BravaRo.My.MySettings.Default.CommPort = "COM9"
