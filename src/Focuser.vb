@@ -85,7 +85,8 @@ Imports System.Runtime.InteropServices
         'Load all settings and take the controller to standard values (AbsolutePosition=0)
         LoadProfileSettings()
 
-        ' init trace log
+        ' init trace log, releasing the one an earlier instance made
+        If log IsNot Nothing Then log.Dispose()
         log = New TraceLogger(Nothing, "BravaRo log file")
         log.Enabled = m_EnableLog
         log.LogMessage("Constructor", "Done")

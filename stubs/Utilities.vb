@@ -85,6 +85,8 @@ Namespace ASCOM.Utilities
     ''' Enabled.
     ''' </summary>
     Public Class TraceLogger
+        Implements IDisposable
+
         Public Property Enabled As Boolean
         Public ReadOnly Property LogFileName As String
 
@@ -97,6 +99,10 @@ Namespace ASCOM.Utilities
             If Not Enabled Then Return
             Directory.CreateDirectory(Path.GetDirectoryName(LogFileName))
             File.AppendAllText(LogFileName, Date.Now.ToString("HH:mm:ss.fff") + " " + Identifier + " " + Message + Environment.NewLine)
+        End Sub
+
+        ''' <summary>Each line opens and closes the file, so nothing stays open to release.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 
