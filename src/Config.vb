@@ -134,10 +134,10 @@ Public Class Config
 
         ' Unlike the read functions, a non-numeric field here raises an exception to the caller
         ' instead of returning False.
-        Dim xx As Integer = CInt(Mid(Stringa3, 4, 7))
+        Dim Echoed_Position As Integer = CInt(Mid(Stringa3, 4, 7))
 
         ' The device echoes the stored position. Any other number means the value was not applied.
-        If xx <> Absolute_Position Then
+        If Echoed_Position <> Absolute_Position Then
             If Focuser.m_EnableLog Then
                 Focuser.log.LogMessage("J_set_Absolute_Position", "Cannot set Absolute Position " + Stringa3)
             End If
@@ -351,28 +351,26 @@ Public Class Config
             Return False
         End If
 
-        Dim text1, text2, text3 As String
+        Dim StringaX As String
         If Hold_Torque Then
-            text3 = "FPWHY"
+            StringaX = "FPWHY"
         Else
-            text3 = "FPWHN"
+            StringaX = "FPWHN"
         End If
-        text1 = String.Format("{0:000}", full)
         ' Zero-padded widths keep the command at 10 characters. For example, True, 80, 30 gives
         ' "FPWHY08030", and 100 still fits as "FPWHY10030".
-        text3 = String.Concat(text3, full.ToString("000"))
-        text2 = String.Format("{0:00}", hold)
-        text3 = String.Concat(text3, hold.ToString("00"))
-        Focuser.USB_WRITE_DATA_STRING(text3 + vbCr)
+        StringaX = String.Concat(StringaX, full.ToString("000"))
+        StringaX = String.Concat(StringaX, hold.ToString("00"))
+        Focuser.USB_WRITE_DATA_STRING(StringaX + vbCr)
 
-        Dim stringa2 As String = Focuser.USB_READ_DATA_STRING()
+        Dim StringaF As String = Focuser.USB_READ_DATA_STRING()
         ' Hold 99 with full 100 also gives exactly 10 characters, so the "A" + last-9
         ' acknowledgement rule holds for every accepted value.
-        text3 = "A" + Right(text3, 9)
-        stringa2 = Left(stringa2, 10)
-        If text3 = stringa2 Then Return True
+        StringaX = "A" + Right(StringaX, 9)
+        StringaF = Left(StringaF, 10)
+        If StringaX = StringaF Then Return True
         If Focuser.m_EnableLog Then
-            Focuser.log.LogMessage("J_set_Torque", "Ack failed " + stringa2)
+            Focuser.log.LogMessage("J_set_Torque", "Ack failed " + StringaF)
         End If
         Return False
     End Function
@@ -486,8 +484,8 @@ Public Class Config
         End If
         ' The value is sent in hundredths and rounded by CInt, which rounds halves to even. For
         ' example, 1.5 gives "FTW150    ", and -100 gives "FTW-10000 ".
-        Dim xx As Integer = CInt(100 * Value)
-        Dim StringaX As String = "FTW" + xx.ToString
+        Dim Hundredths As Integer = CInt(100 * Value)
+        Dim StringaX As String = "FTW" + Hundredths.ToString
         If Len(StringaX) < 10 Then
             Do
                 StringaX = StringaX + " "
