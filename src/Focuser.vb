@@ -90,7 +90,6 @@ Imports System.Runtime.InteropServices
         log = New TraceLogger(Nothing, "BravaRo log file")
         log.Enabled = m_EnableLog
         log.LogMessage("Constructor", "Done")
-        Dim fileName As String = log.LogFileName
     End Sub
 
     ''' <summary>
@@ -397,14 +396,9 @@ Imports System.Runtime.InteropServices
 
             If value Then
 
-                Dim x As Integer
                 Try
 
-                    ' DeviceConnect returns a Boolean and CInt turns True into -1 and False
-                    ' into 0. Assigning x back to m_connected and testing "If x" treat any
-                    ' nonzero value as True.
-                    x = CInt(DeviceConnect())
-                    m_connected = (x)
+                    m_connected = DeviceConnect()
                     If m_EnableLog Then log.LogMessage("Link", "Device Connect " + m_connected.ToString)
 
                 Catch
@@ -412,7 +406,7 @@ Imports System.Runtime.InteropServices
 
                 End Try
 
-                If x Then
+                If m_connected Then
 
                     If m_EnableLog Then log.LogMessage("Link", "Uploading parameters")
                     ' All profile settings are pushed to the controller only after a
@@ -807,7 +801,6 @@ Imports System.Runtime.InteropServices
     End Sub
 
     Public Shared Function DeviceDisconnect() As Boolean
-        Dim ret As Boolean
 
         ' turn off the sensor
         If m_EnableLog Then log.LogMessage("DeviceDisconnect", "Disconnecting")
@@ -823,7 +816,7 @@ Imports System.Runtime.InteropServices
             J_set_Torque(False, m_FullCurrentPercent, m_HoldCurrentPercent)
 
             ' Halt device
-            ret = J_Halt()
+            J_Halt()
             ' The position saved below is the one the motor stopped at, not the last one read
             ' through Position. A failed read (999999) keeps the cached one.
             Dim stopped_position As Integer = J_get_Absolute_Position()
@@ -905,13 +898,10 @@ Imports System.Runtime.InteropServices
         Dim bFound As Boolean
         Dim bOpen As Boolean
         Dim i As Integer
-        Dim pvBuffer As String = Space(64)
         Dim pvSerialBuffer As String = Space(16)
         Dim pvDescriptionBuffer As String = Space(64)
         Dim ser_num As String = Space(64)
-        Dim open_result As Boolean
 
-        open_result = False
         bFound = False
 
         If m_EnableLog Then log.LogMessage("DeviceConnect", "Searching device(s)...")
@@ -936,7 +926,6 @@ Imports System.Runtime.InteropServices
                 ' The serial number is read from the driver's root key, not from a "Profile n"
                 ' subkey, so all four setting profiles share one controller.
                 ser_num = P.GetValue(driverID, "Device Serial Number")
-                P.Dispose()
             End Using
 
             ' if controller serial number is saved in the Windows registries
@@ -1050,10 +1039,9 @@ Imports System.Runtime.InteropServices
 
                         Else
 
-                            open_result = True
                             ' This is the only early exit. Any failure on the serial-number
                             ' path falls through to the scan of all adapters below.
-                            Return open_result
+                            Return True
 
                         End If
 
@@ -1199,10 +1187,6 @@ Imports System.Runtime.InteropServices
                                 Else
                                     log.LogMessage("DeviceConnect", "Device NOT found")
                                 End If
-                                ' bFound becomes True only once the controller behind a
-                                ' matching adapter answers, so the scan goes on past a silent
-                                ' one.
-                                bFound = bOpen
                             End If
 
                             If Not bOpen Then
@@ -1215,8 +1199,8 @@ Imports System.Runtime.InteropServices
 
                             End If
 
-                            ' Reached for every configured adapter, whether or not logging is
-                            ' enabled.
+                            ' bFound becomes True only once the controller behind a matching
+                            ' adapter answers, so the scan goes on past a silent one.
                             bFound = bOpen
                         End If
 
@@ -1254,7 +1238,6 @@ free_init:
             ' root. The next DeviceConnect then tries FT_OpenBySerialNumber with it before
             ' scanning again.
             If bFound Then P.WriteValue(driverID, "Device Serial Number", FT_Serial_Number)
-            P.Dispose()
         End Using
 
         ' Link stores this result as the connection state: True only when a matching adapter
